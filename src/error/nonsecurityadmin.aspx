@@ -1,0 +1,2 @@
+<%@ Page %>
+<p>This page is for security administrators only.</p>
