@@ -26,7 +26,6 @@ Partial Class admin_remotesites
 
     Sub PopulateFields()
 
-        Dim k As String = ""
         Dim dt As New DataTable
 
         dt = Common.QueryRemoteSiteStatistics()
